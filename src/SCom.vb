@@ -763,8 +763,8 @@ Public Class SCom
         If st_Value.Length = 0 Then Return ""
         '文字列のバイト数を取得
         i_Size = System.Text.Encoding.GetEncoding("Shift_JIS").GetByteCount(st_Value)
-        '終わりまで取得になるため Nothing 判定
-        If IsNothing(i_Length) Then
+        '長さ省略(0)は終わりまで取得になるため 0 判定
+        If i_Length = 0 Then
             'その長さにする
             i_SubStr = i_Size - st
         End If
