@@ -107,7 +107,8 @@ Public Class ExcelOutputTests
         File.Delete(m_OutFile)
         File.Delete(Template("template_Ver4.xlsx"))
         File.Delete(Template("template_Ver19.xlsx"))
-        If Directory.Exists(Path.Combine(Application.StartupPath, "log")) Then Directory.Delete(Path.Combine(Application.StartupPath, "log"), True)
+        Dim strLog = Path.Combine(Application.StartupPath, "log")
+        If Directory.Exists(strLog) Then Directory.Delete(strLog, True)
         SCom.m_Ver = "Ver.4"
     End Sub
 End Class

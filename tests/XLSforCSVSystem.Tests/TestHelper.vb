@@ -90,10 +90,10 @@ Public Module TestData
     ''' <summary>
     ''' 読み込みボタン(またはメニュー)を押し、ファイル ダイアログで CSV を選ぶ。表示されたメッセージを返す。
     ''' </summary>
-    Public Function ClickWithFile(pButton As Button, pPath As String, Optional pClick As Action = Nothing) As List(Of String)
+    Public Function ClickWithFile(pItem As Object, pPath As String) As List(Of String)
         Using ans As New DialogAnswerer
             ans.Paths.Enqueue(pPath)
-            If pClick Is Nothing Then pButton.PerformClick() Else pClick()
+            pItem.PerformClick()
             Return ans.Messages
         End Using
     End Function

@@ -69,7 +69,7 @@ Public Class frmMainTests
     Public Sub ReadFamily_Ver4_FromMenu()
         Dim bad As New Dictionary(Of Integer, String) From {{2, "9"}, {6, "鈴木 花子"}, {13, "2011/1/1"}, {43, "12"}}
         Using frm = ShowMain()
-            Assert.Empty(ClickWithFile(Nothing, WriteCsv(45, m_Family4, bad), AddressOf frm.mnuItemCsv2.PerformClick))
+            Assert.Empty(ClickWithFile(frm.mnuItemCsv2, WriteCsv(45, m_Family4, bad)))
 
             Dim good = Rows(frm.dgvList2)(0)
             Assert.Equal("123", good("従業員番号"))
