@@ -319,6 +319,9 @@ Public Class SCom
                                 End If
                             Else
                                 If intIndex = pdt.Columns.Count - 1 Then
+                                    ' The last column is left out: the separator after the last
+                                    ' written column is taken off before the line ends.
+                                    If .Length > 0 AndAlso .Chars(.Length - 1) = ","c Then .Length -= 1
                                     .AppendFormat("{0}", _
                                                    vbCrLf)
                                 End If
@@ -350,6 +353,7 @@ Public Class SCom
                                 End If
                             Else
                                 If J = pdt.Columns.Count - 1 Then
+                                    If .Length > 0 AndAlso .Chars(.Length - 1) = ","c Then .Length -= 1
                                     .AppendFormat("{0}", _
                                                    vbCrLf)
                                 End If
@@ -440,6 +444,9 @@ Public Class SCom
                                 End If
                             Else
                                 If intIndex = pGd.Columns.Count - 1 Then
+                                    ' The last column is hidden: the separator after the last
+                                    ' visible column is taken off before the line ends.
+                                    If .Length > 0 AndAlso .Chars(.Length - 1) = ","c Then .Length -= 1
                                     .AppendFormat("{0}", _
                                                    vbCrLf)
                                 End If
@@ -474,6 +481,7 @@ Public Class SCom
                                 End If
                             Else
                                 If J = pGd.Columns.Count - 1 Then
+                                    If .Length > 0 AndAlso .Chars(.Length - 1) = ","c Then .Length -= 1
                                     .AppendFormat("{0}", _
                                                    vbCrLf)
                                 End If
@@ -506,27 +514,28 @@ Public Class SCom
         Dim FilePath As String = csvText
 
         'CSVファイルを開く
-        Dim MyReader As Microsoft.VisualBasic.FileIO.TextFieldParser =
+        Using MyReader As Microsoft.VisualBasic.FileIO.TextFieldParser =
           New Microsoft.VisualBasic.FileIO.TextFieldParser(FilePath,
             System.Text.Encoding.GetEncoding(932))
 
-        'フィールドが文字で区切られているとする
-        MyReader.TextFieldType = FileIO.FieldType.Delimited
-        ','で区切られているとする
-        MyReader.Delimiters = New String() {","}
-        ' Quoted fields may hold commas and line breaks, and spaces around each field are trimmed.
-        ' A malformed line throws MalformedLineException.
-        MyReader.HasFieldsEnclosedInQuotes = True
-        MyReader.TrimWhiteSpace = True
+            'フィールドが文字で区切られているとする
+            MyReader.TextFieldType = FileIO.FieldType.Delimited
+            ','で区切られているとする
+            MyReader.Delimiters = New String() {","}
+            ' Quoted fields may hold commas and line breaks, and spaces around each field are trimmed.
+            ' A malformed line throws MalformedLineException.
+            MyReader.HasFieldsEnclosedInQuotes = True
+            MyReader.TrimWhiteSpace = True
 
-        '読み込みできる文字がなくなるまで繰り返す
-        While Not MyReader.EndOfData
-            Dim strs() As String = MyReader.ReadFields
-            arr.Add(strs)
-        End While
+            '読み込みできる文字がなくなるまで繰り返す
+            While Not MyReader.EndOfData
+                Dim strs() As String = MyReader.ReadFields
+                arr.Add(strs)
+            End While
 
-        'ファイルを閉じる
-        MyReader.Close()
+            'ファイルを閉じる
+            MyReader.Close()
+        End Using
         Return arr
 
     End Function
@@ -536,55 +545,56 @@ Public Class SCom
         ' All values load as strings, and the first line fixes the column count. An empty file
         ' gives a table with no columns.
         Dim dt As New DataTable
-        Dim parser As New Microsoft.VisualBasic.FileIO.TextFieldParser(fileName, System.Text.Encoding.GetEncoding("shift_jis"))
-        parser.TextFieldType = FileIO.FieldType.Delimited
-        parser.SetDelimiters(separator)
-        parser.HasFieldsEnclosedInQuotes = quote
+        Using parser As New Microsoft.VisualBasic.FileIO.TextFieldParser(fileName, System.Text.Encoding.GetEncoding("shift_jis"))
+            parser.TextFieldType = FileIO.FieldType.Delimited
+            parser.SetDelimiters(separator)
+            parser.HasFieldsEnclosedInQuotes = quote
 
-        'テキストフィールドの終端に達した場合
-        If parser.EndOfData Then Return dt
+            'テキストフィールドの終端に達した場合
+            If parser.EndOfData Then Return dt
 
-        'テキストから１行読み込んで配列に１レコード格納
-        Dim record As String() = parser.ReadFields()
-
-        'フィールド数
-        Dim cNum As Integer = record.Length
-
-        If hasHeader Then
-            'ヘッダーがある場合、列名を作成
-            For n As Integer = 0 To cNum - 1
-                ' Duplicate header names make Columns.Add throw.
-                dt.Columns.Add(New DataColumn(record(n)))
-            Next
-        Else
-            'ヘッダーがない場合、列番号を列名に設定
-            For n As Integer = 0 To cNum - 1
-                ' Unnamed columns get the default names Column1, Column2 and so on.
-                dt.Columns.Add(New DataColumn())
-            Next
-            '１行目をテーブルに追加
-            Dim dr As DataRow = dt.NewRow()
-            For n As Integer = 0 To cNum - 1
-                dr(n) = record(n)
-            Next
-            dt.Rows.Add(dr)
-        End If
-
-        'テキストフィールドの終わりまで繰り返し
-        While Not parser.EndOfData
             'テキストから１行読み込んで配列に１レコード格納
-            record = parser.ReadFields()
-            Dim dr As DataRow = dt.NewRow()
-            ' Extra fields in later lines are dropped. A line with fewer fields than the first
-            ' throws.
-            For n As Integer = 0 To dt.Columns.Count - 1
-                dr(n) = record(n)
-            Next
-            'レコードを追加
-            dt.Rows.Add(dr)
-        End While
+            Dim record As String() = parser.ReadFields()
 
-        Return dt
+            'フィールド数
+            Dim cNum As Integer = record.Length
+
+            If hasHeader Then
+                'ヘッダーがある場合、列名を作成
+                For n As Integer = 0 To cNum - 1
+                    ' Duplicate header names make Columns.Add throw.
+                    dt.Columns.Add(New DataColumn(record(n)))
+                Next
+            Else
+                'ヘッダーがない場合、列番号を列名に設定
+                For n As Integer = 0 To cNum - 1
+                    ' Unnamed columns get the default names Column1, Column2 and so on.
+                    dt.Columns.Add(New DataColumn())
+                Next
+                '１行目をテーブルに追加
+                Dim dr As DataRow = dt.NewRow()
+                For n As Integer = 0 To cNum - 1
+                    dr(n) = record(n)
+                Next
+                dt.Rows.Add(dr)
+            End If
+
+            'テキストフィールドの終わりまで繰り返し
+            While Not parser.EndOfData
+                'テキストから１行読み込んで配列に１レコード格納
+                record = parser.ReadFields()
+                Dim dr As DataRow = dt.NewRow()
+                ' Extra fields in later lines are dropped. A line with fewer fields than the first
+                ' throws.
+                For n As Integer = 0 To dt.Columns.Count - 1
+                    dr(n) = record(n)
+                Next
+                'レコードを追加
+                dt.Rows.Add(dr)
+            End While
+
+            Return dt
+        End Using
     End Function
     ''' <summary>
     '''  期間の重複チェック

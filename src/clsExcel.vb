@@ -331,9 +331,10 @@ Public Class clsExcel
                 Finally
                     If workbook IsNot Nothing Then
                         Try
-                            ' The workbook is closed before it is released, so the output file is
-                            ' no longer held open after the function returns.
-                            workbook.Close()
+                            ' The workbook is closed without saving before it is released, so no
+                            ' save prompt can stall this instance after a failed write, and the
+                            ' output file is no longer held open after the function returns.
+                            workbook.Close(False)
                         Finally
                             System.Runtime.InteropServices.Marshal.ReleaseComObject(workbook)
                         End Try

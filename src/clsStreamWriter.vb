@@ -93,8 +93,8 @@ Public Class clsStreamWriter
         ' One timestamp is taken once so every line of a multi-line message shares it.
         strLogAddDate = Date.Now.ToString("yyyy/MM/dd HH:mm:ss.fff")
         Using sw As New System.IO.StreamWriter(strFileName, True, System.Text.Encoding.GetEncoding("Shift_JIS"))
-            ' Each piece split at a carriage return becomes its own stamped line.
-            For Each LogLine In pstrErrorlogMsg.Split(ControlChars.Cr)
+            ' Each piece split at a line break (CR+LF, CR or LF) becomes its own stamped line.
+            For Each LogLine In pstrErrorlogMsg.Split(New String() {vbCrLf, vbCr, vbLf}, StringSplitOptions.None)
                 sw.WriteLine(String.Format("{0} {1}", strLogAddDate, LogLine))
             Next
         End Using

@@ -9,6 +9,7 @@ Imports System.Text.RegularExpressions
 Public Class frmMain
     Private Const CON_COLUMNS_CNT1 As Integer = 493
     Private Const CON_COLUMNS_CNT2 As Integer = 39
+    Private Const CON_COLUMNS_CNT2_VER4 As Integer = 45
     ''' <summary>
     ''' This prefix marks a stored cell value that failed a check. The grid paints such cells red
     ''' and hides the prefix, and the export strips it.
@@ -321,8 +322,10 @@ Public Class frmMain
         openDia.CheckFileExists = False
         openDia.CheckPathExists = False
 
-        If openDia.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            strXlsxFile = openDia.FileName
+        Dim dlgResult As DialogResult = openDia.ShowDialog()
+        strXlsxFile = openDia.FileName
+        openDia.Dispose()
+        If dlgResult = Windows.Forms.DialogResult.OK Then
             If System.IO.File.Exists(strXlsxFile) Then
                 If MessageBox.Show("上書きしますか？", "確認", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.No Then
                     Exit Sub
@@ -396,6 +399,7 @@ Public Class frmMain
 
         Dim frm1 As New frmVersion
         frm1.ShowDialog(Me)
+        frm1.Dispose()
 
         ' Rows loaded under the old layout do not fit the new columns. Both lists and their
         ' counters are cleared before pInit rebuilds m_dtList and the template path.
@@ -456,11 +460,14 @@ Public Class frmMain
             '■文字コードの自動認識
             Dim dtRead As DataTable = SCom.ReadCSV(True, pCsvPath, ",", True)
 
-            ' The employee CSV needs at least 493 columns and the family CSV at least 39. A file
-            ' with fewer is rejected before any row is read; extra columns are accepted.
+            ' The employee CSV needs at least 493 columns and the family CSV at least 39 (45 for
+            ' Ver.4, whose rules read up to column index 44). A file with fewer is rejected before
+            ' any row is read; extra columns are accepted.
             Dim intCnt As Integer = 0
             If pstrMode = "従業員情報" Then
                 intCnt = CON_COLUMNS_CNT1
+            ElseIf SCom.m_Ver = "Ver.4" Then
+                intCnt = CON_COLUMNS_CNT2_VER4
             Else
                 intCnt = CON_COLUMNS_CNT2
             End If
@@ -502,9 +509,9 @@ Public Class frmMain
                         Else
                             strTemp = strTemp
                         End If
-                        '6桁0パディング
+                        '6桁0パディング(Integer を超える桁数の数字も Decimal で変換する)
                         If IsNumeric(strTemp) = True Then
-                            strTemp = String.Format("{0:000000}", CInt(strTemp))
+                            strTemp = String.Format("{0:000000}", CDec(strTemp))
                         End If
                         dr.Item("従業員番号") = strTemp
 
@@ -962,14 +969,12 @@ Public Class frmMain
                         '標準報酬月額
                         strTemp = dtRead.Rows(intRowCnt).Item(124).ToString
                         ' Numeric input is multiplied by 1000 before the length rule, and the
-                        ' Integer result is turned back into a string implicitly. Example: "300"
+                        ' Long result is turned back into a string implicitly. Example: "300"
                         ' becomes 300000 (six digits, accepted) and "10000" becomes 10000000
-                        ' (eight digits, flagged). Integer arithmetic throws OverflowException
-                        ' once the input exceeds 2147483, and the Catch of this method then ends
-                        ' the whole file with an error dialog. Non-numeric text is kept as it is
-                        ' and only its length is checked.
+                        ' (eight digits, flagged), as does an input above the Integer range.
+                        ' Non-numeric text is kept as it is and only its length is checked.
                         If IsNumeric(strTemp) = True Then
-                            strTemp = CInt(strTemp) * 1000
+                            strTemp = CLng(strTemp) * 1000
                         End If
                         If strTemp <> "" Then
                             If strTemp.Length > 7 Then
@@ -1368,9 +1373,9 @@ Public Class frmMain
                         Else
                             strTemp = strTemp
                         End If
-                        '6桁0パディング
+                        '6桁0パディング(Integer を超える桁数の数字も Decimal で変換する)
                         If IsNumeric(strTemp) = True Then
-                            strTemp = String.Format("{0:000000}", CInt(strTemp))
+                            strTemp = String.Format("{0:000000}", CDec(strTemp))
                         End If
                         dr.Item("従業員番号") = strTemp
 

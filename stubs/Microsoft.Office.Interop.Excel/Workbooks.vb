@@ -41,7 +41,10 @@ Public Class Workbook
         End Get
     End Property
 
-    Public Sub Close()
+    ''' <summary>
+    ''' ブックを閉じる(保存は SaveAs だけが行うため、SaveChanges は受け取るだけ)
+    ''' </summary>
+    Public Sub Close(Optional SaveChanges As Object = Nothing)
         If m_Book IsNot Nothing Then
             m_Book.Dispose()
             m_Book = Nothing

@@ -69,7 +69,7 @@ Public Class SComTests
 
                 ans.Paths.Enqueue(strPath)
                 Assert.Equal(0, SCom.fMakeCSV_GRID(grid, strErr))
-                Assert.Equal("""列A""," & vbCrLf & """1""," & vbCrLf & Environment.NewLine, File.ReadAllText(strPath, Text.Encoding.GetEncoding("Shift_JIS")))
+                Assert.Equal("""列A""" & vbCrLf & """1""" & vbCrLf & Environment.NewLine, File.ReadAllText(strPath, Text.Encoding.GetEncoding("Shift_JIS")))
 
                 ans.Paths.Enqueue(strPath)
                 Assert.Equal(1, SCom.fMakeCSV(dt.Clone(), strErr))

@@ -13,6 +13,9 @@ Public Class frmMainTests
     ''' <summary>Ver.4 の従業員情報：名・性別・生年月日・被保険者番号が不正な行</summary>
     Private Shared ReadOnly m_EmployeeBad4 As New Dictionary(Of Integer, String) From {
         {2, "abc"}, {3, "佐藤"}, {5, "3"}, {310, "123"}}
+    ''' <summary>Ver.4 の従業員情報：Integer を超える従業員番号の行(そのまま正しい行)</summary>
+    Private Shared ReadOnly m_EmployeeLongNo4 As New Dictionary(Of Integer, String) From {
+        {2, "12345678901"}, {3, "鈴木　一"}, {6, "1990/1/1"}}
     ''' <summary>Ver.4 の家族情報：正しい行</summary>
     Private Shared ReadOnly m_Family4 As New Dictionary(Of Integer, String) From {
         {2, "123"}, {6, "山田 次郎"}, {7, "ﾔﾏﾀﾞ  ｼﾞﾛｳ"}, {13, "2010/5/6"}, {14, "1"}, {15, "長男"},
@@ -37,7 +40,7 @@ Public Class frmMainTests
     <Fact>
     Public Sub ReadEmployee_Ver4_ConvertsGoodRowAndMarksBadRow()
         Using frm = ShowMain()
-            Assert.Empty(ClickWithFile(frm.btnReadCSV1, WriteCsv(493, m_Employee4, m_EmployeeBad4)))
+            Assert.Empty(ClickWithFile(frm.btnReadCSV1, WriteCsv(493, m_Employee4, m_EmployeeBad4, m_EmployeeLongNo4)))
 
             Dim good = Rows(frm.dgvList1)(0)
             Assert.Equal({"000123", "@None@", "1980/01/02", "山田", "太郎", "ヤマダ", "タロウ", "男", "100-0001", "東京都", "千代田区", "千代田1-1", "", "チヨダク", "@None@", "@None@",
@@ -49,6 +52,7 @@ Public Class frmMainTests
             Assert.Equal("@Error@3", bad("性別"))
             Assert.Equal("@Error@", bad("生年月日"))
             Assert.Equal("@Error@123", bad("被保険者番号"))
+            Assert.Equal("12345678901", Rows(frm.dgvList1)(2)("従業員番号"))
             Assert.Equal("【2行目】(生年月日):必須項目です。" & vbCrLf & "【2行目】(名):必須項目です。" & vbCrLf & "【2行目】(性別):不正な値です。" & vbCrLf &
                          "【2行目】(被保険者番号):不正な形式です。([XXXX-XXXXXX-X]または[XXXX-XXXXXX])" & vbCrLf, frm.txtErr1.Text)
 
@@ -56,7 +60,7 @@ Public Class frmMainTests
             Assert.Equal("3", frm.dgvList1.Rows(1).Cells("性別").FormattedValue)
             Assert.Equal("", frm.dgvList1.Rows(0).Cells("続柄").FormattedValue)
 
-            Assert.Equal("従業員情報OK：1件    家族情報OK：0件", frm.lblStatusKensuOK.Text)
+            Assert.Equal("従業員情報OK：2件    家族情報OK：0件", frm.lblStatusKensuOK.Text)
             Assert.Equal("    従業員情報NG：1件", frm.lblStatusKensuNG.Text)
             Assert.False(frm.btnExcelOut.Enabled)
             frm.chkExcel.Checked = True
@@ -95,10 +99,12 @@ Public Class frmMainTests
         Dim employee As New Dictionary(Of Integer, String) From {
             {1, "42"}, {3, "田中 一郎"}, {5, "2"}, {6, "1990/12/31"}, {8, "北海道札幌市中央区北1条"}, {48, "2015/4/1"},
             {104, "2021/4/1"}, {124, "300"}, {140, "12123456"}, {198, "1234567890"}, {332, "x"}}
+        ' Integer を超える従業員番号・標準報酬月額
+        Dim employeeLong As New Dictionary(Of Integer, String) From {{1, "12345678901"}, {3, "田中 二郎"}, {6, "1991/1/1"}, {124, "2500000"}}
         Dim family As New Dictionary(Of Integer, String) From {
             {1, "42"}, {5, "田中 花"}, {11, "2012/2/3"}, {12, "2"}, {13, "次女"}, {27, "1234"}, {28, "567890"}, {17, "2012/2/3"}}
         Using frm = ShowMain("Ver.19")
-            ClickWithFile(frm.btnReadCSV1, WriteCsv(493, employee))
+            ClickWithFile(frm.btnReadCSV1, WriteCsv(493, employee, employeeLong))
             ClickWithFile(frm.btnReadCSV2, WriteCsv(39, family))
 
             Dim emp = Rows(frm.dgvList1)(0)
@@ -117,7 +123,9 @@ Public Class frmMainTests
             Assert.Equal("1234-567890", emp("被保険者番号"))
             Assert.Equal("@Error@x", emp("出産年月日"))
             Assert.Equal("@None@", emp("扶：続柄詳細"))
-            Assert.Equal("【1行目】(出産年月日):不正な日付です。" & vbCrLf & "【1行目】(厚生年金整理番号):1～6桁です。" & vbCrLf, frm.txtErr1.Text)
+            Assert.Equal({"12345678901", "@Error@2500000000"}, {Rows(frm.dgvList1)(1)("従業員番号"), Rows(frm.dgvList1)(1)("標準報酬月額")})
+            Assert.Equal("【1行目】(出産年月日):不正な日付です。" & vbCrLf & "【1行目】(厚生年金整理番号):1～6桁です。" & vbCrLf &
+                         "【2行目】(標準報酬月額):1～7桁です。" & vbCrLf, frm.txtErr1.Text)
 
             Dim fam = Rows(frm.dgvList2)(0)
             Assert.Equal("子", fam("続柄"))
@@ -127,7 +135,7 @@ Public Class frmMainTests
             Assert.Equal("2012/02/03", fam("扶：扶養になった日"))
             Assert.Equal("@None@", fam("標準報酬月額"))
             Assert.Equal("従業員情報OK：0件    家族情報OK：1件", frm.lblStatusKensuOK.Text)
-            Assert.Equal("    従業員情報NG：1件", frm.lblStatusKensuNG.Text)
+            Assert.Equal("    従業員情報NG：2件", frm.lblStatusKensuNG.Text)
         End Using
     End Sub
 
@@ -139,7 +147,7 @@ Public Class frmMainTests
             Assert.Null(frm.dgvList1.DataSource)
 
             msgs = ClickWithFile(frm.btnReadCSV2, WriteCsv(38, m_Family4))
-            Assert.Equal({"csvファイルのフォーマットが異なります。" & vbCrLf & "■全39列" & vbCrLf}, msgs)
+            Assert.Equal({"csvファイルのフォーマットが異なります。" & vbCrLf & "■全45列" & vbCrLf}, msgs)
             Assert.Null(frm.dgvList2.DataSource)
             Assert.Equal("従業員情報OK：0件    家族情報OK：0件", frm.lblStatusKensuOK.Text)
         End Using
