@@ -84,7 +84,7 @@ Public Class ClsRootProperty
     Public Shared Property SYAINCD() As Integer
         '設定されたプロパティ値を返します
         Get
-            SYAINCD = CInt(m_SyainCd)
+            SYAINCD = m_SyainCd
         End Get
         '値をプロパティに設定します
         Set(ByVal value As Integer)

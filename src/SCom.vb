@@ -112,7 +112,7 @@ Public Class SCom
         fGetWareki = ""
         'INTEGERの長さを調べる
         If "YYYYMMDD".Length <> pbarth.ToString.Length Then
-            fGetWareki = String.Format("平成00年00月00日")
+            fGetWareki = "平成00年00月00日"
             Exit Function
         End If
 
@@ -124,7 +124,6 @@ Public Class SCom
         Dim strDD = SCom.Mid(strYYYYMMDD2, 7, 2)
         Dim date1 As New DateTime(CInt(strYYYY), CInt(strMM), CInt(strDD), 0, 0, 0)
 
-        Dim jc As New System.Globalization.JapaneseCalendar()
         Dim jpCl As New System.Globalization.CultureInfo("ja-JP", True)
         jpCl.DateTimeFormat.Calendar = New System.Globalization.JapaneseCalendar()
         fGetWareki = date1.ToString("ggyy年M月d日", jpCl)
@@ -139,11 +138,10 @@ Public Class SCom
         ' throwing. The result carries no time of day.
         jpCl1.DateTimeFormat.Calendar = New System.Globalization.JapaneseCalendar()
 
-        Dim str As String = pWareki '"平成15年1月10日"
         '文字列を日付にする
         Dim d As Date
         Try
-            d = DateTime.ParseExact(str, "ggyy年M月d日", jpCl1)
+            d = DateTime.ParseExact(pWareki, "ggyy年M月d日", jpCl1)
         Catch Exception As Exception
             fGetSeireki = Date.MinValue
             Exit Function
@@ -427,19 +425,19 @@ Public Class SCom
                                 If pKakomiFlg = True Then
                                     If intIndex = pGd.Columns.Count - 1 Then
                                         .AppendFormat("{0}{1}{2}{3}", _
-                                                      """", pGd.Columns(intIndex).HeaderText.ToString.Replace("""", """"""), """", _
+                                                      """", pGd.Columns(intIndex).HeaderText.Replace("""", """"""), """", _
                                                       vbCrLf)
                                     Else
                                         .AppendFormat("{0}{1}{2},", _
-                                                      """", pGd.Columns(intIndex).HeaderText.ToString.Replace("""", """"""), """")
+                                                      """", pGd.Columns(intIndex).HeaderText.Replace("""", """"""), """")
                                     End If
                                 Else
                                     If intIndex = pGd.Columns.Count - 1 Then
                                         .AppendFormat("{0}{1}", _
-                                                        pGd.Columns(intIndex).HeaderText.ToString, _
+                                                        pGd.Columns(intIndex).HeaderText, _
                                                         vbCrLf)
                                     Else
-                                        .AppendFormat("{0},", pGd.Columns(intIndex).HeaderText.ToString)
+                                        .AppendFormat("{0},", pGd.Columns(intIndex).HeaderText)
                                     End If
                                 End If
                             Else

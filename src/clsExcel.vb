@@ -306,7 +306,6 @@ Public Class clsExcel
                                     System.Runtime.InteropServices.Marshal.ReleaseComObject(range)
                                 End If
                             End Try
-                            Dim pstr_SaveFileName As String = pstrOutFileName
                             ' Alerts are turned off so SaveAs replaces an existing output file
                             ' without showing a confirmation dialog. That dialog would stall this
                             ' automated Excel instance.
@@ -314,7 +313,7 @@ Public Class clsExcel
 
                             ' SaveAs on the sheet saves its whole workbook under the new name, so
                             ' the template file on disk is not modified.
-                            worksheet.SaveAs(pstr_SaveFileName)
+                            worksheet.SaveAs(pstrOutFileName)
                             ' Alerts are turned back on only after SaveAs has returned without an
                             ' error.
                             app.DisplayAlerts = True

@@ -1,8 +1,6 @@
 Imports System.Text
 
 Public Class clsStreamWriter
-    Dim m_FolePaths As String
-
     ''' <summary>
     ''' TRACELOG.txtに出力
     ''' </summary>
@@ -31,7 +29,7 @@ Public Class clsStreamWriter
                 ' Files from the 10th newest onward are deleted, keeping 9 older files; today's
                 ' file may not exist yet, so up to 10 remain after writing.
                 If d_cnt >= 10 Then
-                    System.IO.File.Delete(String.Format(strLogFile))
+                    System.IO.File.Delete(strLogFile)
                 End If
             Next
         Catch ex As Exception
@@ -73,7 +71,7 @@ Public Class clsStreamWriter
             For Each strLogFile In dirs
                 d_cnt += 1
                 If d_cnt >= 10 Then
-                    System.IO.File.Delete(String.Format(strLogFile))
+                    System.IO.File.Delete(strLogFile)
                 End If
             Next
         Catch ex As Exception

@@ -228,7 +228,6 @@ Public Class frmMain
     ''' <param name="e"></param>
     ''' <remarks></remarks>
     Private Sub dgvList1_CellFormatting(sender As Object, e As DataGridViewCellFormattingEventArgs) Handles dgvList1.CellFormatting, dgvList2.CellFormatting
-        Dim dgv As DataGridView = CType(sender, DataGridView)
         ' The marks are prefixes on the stored value: "@Error@abc" shows "abc" on red, and a bare
         ' "@Error@" from an empty required field shows an empty red cell. Only the displayed value
         ' changes; the DataTable keeps the mark, which is why the export strips it again. The
@@ -257,7 +256,7 @@ Public Class frmMain
             MessageBox.Show("テンプレートファイルは特別な事情が無い限り、変更・修正を行わないでください", "警告", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             System.Diagnostics.Process.Start(m_strTemplateFile)
         Else
-            MessageBox.Show(String.Format("テンプレートファイル(template.xlsx)が存在しません。"), "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show("テンプレートファイル(template.xlsx)が存在しません。", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End If
     End Sub
 
@@ -304,7 +303,7 @@ Public Class frmMain
     Private Sub mnuItemExcel_Click(sender As Object, e As EventArgs) Handles mnuItemExcel.Click
         '存在チェック
         If IO.File.Exists(m_strTemplateFile) = False Then
-            MessageBox.Show(String.Format("テンプレートファイル(template.xlsx)が存在しません。"), "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show("テンプレートファイル(template.xlsx)が存在しません。", "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End If
 
@@ -337,15 +336,13 @@ Public Class frmMain
                 lblStatusKensuOK.Text = "出力中・・・"
                 lblStatusKensuNG.Text = ""
 
-                Dim dtWork As New DataTable
                 ' Clone copies the columns without rows, so dtWork starts empty with the current
                 ' template's layout.
-                dtWork = m_dtList.Clone
+                Dim dtWork As DataTable = m_dtList.Clone
 
                 'DGV1の反映
                 For intRowCnt As Integer = 0 To dgvList1.RowCount - 1
-                    Dim dr As DataRow = Nothing
-                    dr = dtWork.NewRow
+                    Dim dr As DataRow = dtWork.NewRow
                     For intClmCnt As Integer = 0 To dgvList1.ColumnCount - 1
                         ' Cells are copied by position. This works because both grids are bound to
                         ' clones of m_dtList and share its column order, and mnuItemVersion clears
@@ -359,8 +356,7 @@ Public Class frmMain
 
                 'DGV2の反映
                 For intRowCnt As Integer = 0 To dgvList2.RowCount - 1
-                    Dim dr As DataRow = Nothing
-                    dr = dtWork.NewRow
+                    Dim dr As DataRow = dtWork.NewRow
                     For intClmCnt As Integer = 0 To dgvList2.ColumnCount - 1
                         dr(intClmCnt) = dgvList2.Rows(intRowCnt).Cells(intClmCnt).Value.ToString.Replace(CON_ERROR_MARK, "").Replace(CON_NONE_MARK, "")
                     Next
@@ -381,7 +377,7 @@ Public Class frmMain
                 ' The log receives the full exception text; the dialog shows only the message.
                 clsStreamWriter.fERRLOG(ex.ToString)
                 lblStatusKensuOK.Text = "エラー"
-                lblStatusKensuNG.Text = ex.Message.ToString
+                lblStatusKensuNG.Text = ex.Message
                 Dim strMessage As String = String.Format("エラー:{0}{1}", vbCrLf, ex.Message)
                 MessageBox.Show(strMessage, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Finally
@@ -482,8 +478,7 @@ Public Class frmMain
             End If
 
             Dim dr As DataRow = Nothing
-            Dim dtTemp As New DataTable
-            dtTemp = m_dtList.Clone
+            Dim dtTemp As DataTable = m_dtList.Clone
             Dim strErr1 As String = ""
             For intRowCnt As Integer = 0 To dtRead.Rows.Count - 1
                 dr = dtTemp.NewRow
@@ -506,8 +501,6 @@ Public Class frmMain
                         ElseIf strTemp.Length > 50 Then
                             strErr1 = strErr1 & String.Format("【{0}行目】({1}):{2}文字以下です。{3}", intRowCnt + 1, "従業員番号", 50, vbCrLf)
                             strTemp = CON_ERROR_MARK & strTemp
-                        Else
-                            strTemp = strTemp
                         End If
                         '6桁0パディング(Integer を超える桁数の数字も Decimal で変換する)
                         If IsNumeric(strTemp) = True Then
@@ -561,8 +554,6 @@ Public Class frmMain
                         ElseIf strSei.Length > 20 Then
                             strErr1 = strErr1 & String.Format("【{0}行目】({1}):{2}文字以下です。{3}", intRowCnt + 1, "姓", 20, vbCrLf)
                             strSei = CON_ERROR_MARK & strSei
-                        Else
-                            strSei = strSei
                         End If
                         dr.Item("姓") = strSei
 
@@ -572,8 +563,6 @@ Public Class frmMain
                         ElseIf strMei.Length > 20 Then
                             strErr1 = strErr1 & String.Format("【{0}行目】({1}):{2}文字以下です。{3}", intRowCnt + 1, "名", 20, vbCrLf)
                             strMei = CON_ERROR_MARK & strMei
-                        Else
-                            strMei = strMei
                         End If
                         dr.Item("名") = strMei
 
@@ -604,16 +593,12 @@ Public Class frmMain
                         If strSei.Length > 20 Then
                             strErr1 = strErr1 & String.Format("【{0}行目】({1}):{2}文字以下です。{3}", intRowCnt + 1, "姓 (カナ)", 20, vbCrLf)
                             strSei = CON_ERROR_MARK & strSei
-                        Else
-                            strSei = strSei
                         End If
                         dr.Item("姓 (カナ)") = StrConv(strSei, VbStrConv.Wide, &H411)
 
                         If strMei.Length > 20 Then
                             strErr1 = strErr1 & String.Format("【{0}行目】({1}):{2}文字以下です。{3}", intRowCnt + 1, "名 (カナ)", 20, vbCrLf)
                             strMei = CON_ERROR_MARK & strMei
-                        Else
-                            strMei = strMei
                         End If
                         dr.Item("名 (カナ)") = StrConv(strMei, VbStrConv.Wide, &H411)
 
@@ -756,8 +741,7 @@ Public Class frmMain
                         '電話番号□
                         strTemp = dtRead.Rows(intRowCnt).Item(11).ToString
                         If strTemp <> "" Then
-                            Dim blnRtn As Boolean = SCom.IsTelNo(strTemp)
-                            If blnRtn = False Then
+                            If SCom.IsTelNo(strTemp) = False Then
                                 strErr1 = strErr1 & String.Format("【{0}行目】({1}):不正な形式です。{2}", intRowCnt + 1, "電話番号", vbCrLf)
                                 strTemp = CON_ERROR_MARK & strTemp
                             End If
@@ -1033,8 +1017,7 @@ Public Class frmMain
                         End If
                         If strTemp <> "" Then
                             Dim regex1 As New Regex("^\d\d\d\d-\d\d\d\d\d\d-\d$|^\d\d\d\d-\d\d\d\d\d\d$")
-                            Dim isResult As Boolean = regex1.IsMatch(strTemp)
-                            If isResult = False Then
+                            If regex1.IsMatch(strTemp) = False Then
                                 strErr1 = strErr1 & String.Format("【{0}行目】({1}):不正な形式です。([XXXX-XXXXXX-X]または[XXXX-XXXXXX]){2}", intRowCnt + 1, "被保険者番号", vbCrLf)
                                 strTemp = CON_ERROR_MARK & strTemp
                             End If
@@ -1055,8 +1038,6 @@ Public Class frmMain
                         ElseIf strTemp.Length > 50 Then
                             strErr1 = strErr1 & String.Format("【{0}行目】({1}):{2}文字以下です。{3}", intRowCnt + 1, "従業員番号", 50, vbCrLf)
                             strTemp = CON_ERROR_MARK & strTemp
-                        Else
-                            strTemp = strTemp
                         End If
                         dr.Item("従業員番号") = strTemp
 
@@ -1106,8 +1087,6 @@ Public Class frmMain
                         ElseIf strSei.Length > 20 Then
                             strErr1 = strErr1 & String.Format("【{0}行目】({1}):{2}文字以下です。{3}", intRowCnt + 1, "姓", 20, vbCrLf)
                             strSei = CON_ERROR_MARK & strSei
-                        Else
-                            strSei = strSei
                         End If
                         dr.Item("姓") = strSei
 
@@ -1117,8 +1096,6 @@ Public Class frmMain
                         ElseIf strMei.Length > 20 Then
                             strErr1 = strErr1 & String.Format("【{0}行目】({1}):{2}文字以下です。{3}", intRowCnt + 1, "名", 20, vbCrLf)
                             strMei = CON_ERROR_MARK & strMei
-                        Else
-                            strMei = strMei
                         End If
                         dr.Item("名") = strMei
 
@@ -1150,16 +1127,12 @@ Public Class frmMain
                         If strSei.Length > 20 Then
                             strErr1 = strErr1 & String.Format("【{0}行目】({1}):{2}文字以下です。{3}", intRowCnt + 1, "姓 (カナ)", 20, vbCrLf)
                             strSei = CON_ERROR_MARK & strSei
-                        Else
-                            strSei = strSei
                         End If
                         dr.Item("姓 (カナ)") = StrConv(strSei, VbStrConv.Wide, &H411)
 
                         If strMei.Length > 20 Then
                             strErr1 = strErr1 & String.Format("【{0}行目】({1}):{2}文字以下です。{3}", intRowCnt + 1, "名 (カナ)", 20, vbCrLf)
                             strMei = CON_ERROR_MARK & strMei
-                        Else
-                            strMei = strMei
                         End If
                         dr.Item("名 (カナ)") = StrConv(strMei, VbStrConv.Wide, &H411)
 
@@ -1268,8 +1241,7 @@ Public Class frmMain
                         '電話番号□
                         strTemp = dtRead.Rows(intRowCnt).Item(10).ToString
                         If strTemp <> "" Then
-                            Dim blnRtn As Boolean = SCom.IsTelNo(strTemp)
-                            If blnRtn = False Then
+                            If SCom.IsTelNo(strTemp) = False Then
                                 strErr1 = strErr1 & String.Format("【{0}行目】({1}):不正な値です。{2}", intRowCnt + 1, "電話番号", vbCrLf)
                                 strTemp = CON_ERROR_MARK & strTemp
                             End If
@@ -1370,8 +1342,6 @@ Public Class frmMain
                         ElseIf strTemp.Length > 50 Then
                             strErr1 = strErr1 & String.Format("【{0}行目】({1}):{2}文字以下です。{3}", intRowCnt + 1, "従業員番号", 50, vbCrLf)
                             strTemp = CON_ERROR_MARK & strTemp
-                        Else
-                            strTemp = strTemp
                         End If
                         '6桁0パディング(Integer を超える桁数の数字も Decimal で変換する)
                         If IsNumeric(strTemp) = True Then
@@ -1424,8 +1394,6 @@ Public Class frmMain
                         ElseIf strSei.Length > 20 Then
                             strErr1 = strErr1 & String.Format("【{0}行目】({1}):{2}文字以下です。{3}", intRowCnt + 1, "姓", 20, vbCrLf)
                             strSei = CON_ERROR_MARK & strSei
-                        Else
-                            strSei = strSei
                         End If
                         dr.Item("姓") = strSei
 
@@ -1435,8 +1403,6 @@ Public Class frmMain
                         ElseIf strMei.Length > 20 Then
                             strErr1 = strErr1 & String.Format("【{0}行目】({1}):{2}文字以下です。{3}", intRowCnt + 1, "名", 20, vbCrLf)
                             strMei = CON_ERROR_MARK & strMei
-                        Else
-                            strMei = strMei
                         End If
                         dr.Item("名") = strMei
 
@@ -1464,16 +1430,12 @@ Public Class frmMain
                         If strSei.Length > 20 Then
                             strErr1 = strErr1 & String.Format("【{0}行目】({1}):{2}文字以下です。{3}", intRowCnt + 1, "姓 (カナ)", 20, vbCrLf)
                             strSei = CON_ERROR_MARK & strSei
-                        Else
-                            strSei = strSei
                         End If
                         dr.Item("姓 (カナ)") = StrConv(strSei, VbStrConv.Wide, &H411)
 
                         If strMei.Length > 20 Then
                             strErr1 = strErr1 & String.Format("【{0}行目】({1}):{2}文字以下です。{3}", intRowCnt + 1, "名 (カナ)", 20, vbCrLf)
                             strMei = CON_ERROR_MARK & strMei
-                        Else
-                            strMei = strMei
                         End If
                         dr.Item("名 (カナ)") = StrConv(strMei, VbStrConv.Wide, &H411)
 
@@ -1577,8 +1539,7 @@ Public Class frmMain
                         '電話番号□
                         strTemp = dtRead.Rows(intRowCnt).Item(11).ToString
                         If strTemp <> "" Then
-                            Dim blnRtn As Boolean = SCom.IsTelNo(strTemp)
-                            If blnRtn = False Then
+                            If SCom.IsTelNo(strTemp) = False Then
                                 strErr1 = strErr1 & String.Format("【{0}行目】({1}):不正な形式です。{2}", intRowCnt + 1, "電話番号", vbCrLf)
                                 strTemp = CON_ERROR_MARK & strTemp
                             End If
@@ -1589,8 +1550,7 @@ Public Class frmMain
                         If strTemp = "" Then
                             strTemp = dtRead.Rows(intRowCnt).Item(12).ToString
                             If strTemp <> "" Then
-                                Dim blnRtn As Boolean = SCom.IsTelNo(strTemp)
-                                If blnRtn = False Then
+                                If SCom.IsTelNo(strTemp) = False Then
                                     strErr1 = strErr1 & String.Format("【{0}行目】({1}):不正な形式です。{2}", intRowCnt + 1, "電話番号", vbCrLf)
                                     strTemp = CON_ERROR_MARK & strTemp
                                 End If
@@ -1601,8 +1561,7 @@ Public Class frmMain
                         'メールアドレス
                         strTemp = dtRead.Rows(intRowCnt).Item(14).ToString
                         If strTemp <> "" Then
-                            Dim blnRtn As Boolean = SCom.IsValidMailAddress(strTemp)
-                            If blnRtn = False Then
+                            If SCom.IsValidMailAddress(strTemp) = False Then
                                 strErr1 = strErr1 & String.Format("【{0}行目】({1}):不正な形式です。{2}", intRowCnt + 1, "メールアドレス", vbCrLf)
                                 strTemp = CON_ERROR_MARK & strTemp
                             End If
@@ -1761,8 +1720,7 @@ Public Class frmMain
                         End If
                         If strTemp <> "" Then
                             Dim regex1 As New Regex("^\d\d\d\d-\d\d\d\d\d\d-\d$|^\d\d\d\d-\d\d\d\d\d\d$")
-                            Dim isResult As Boolean = regex1.IsMatch(strTemp)
-                            If isResult = False Then
+                            If regex1.IsMatch(strTemp) = False Then
                                 strErr1 = strErr1 & String.Format("【{0}行目】({1}):不正な形式です。([XXXX-XXXXXX-X]または[XXXX-XXXXXX]){2}", intRowCnt + 1, "被保険者番号", vbCrLf)
                                 strTemp = CON_ERROR_MARK & strTemp
                             End If
@@ -1783,8 +1741,6 @@ Public Class frmMain
                         ElseIf strTemp.Length > 50 Then
                             strErr1 = strErr1 & String.Format("【{0}行目】({1}):{2}文字以下です。{3}", intRowCnt + 1, "従業員番号", 50, vbCrLf)
                             strTemp = CON_ERROR_MARK & strTemp
-                        Else
-                            strTemp = strTemp
                         End If
                         dr.Item("従業員番号") = strTemp
 
@@ -1846,8 +1802,6 @@ Public Class frmMain
                         ElseIf strSei.Length > 20 Then
                             strErr1 = strErr1 & String.Format("【{0}行目】({1}):{2}文字以下です。{3}", intRowCnt + 1, "姓", 20, vbCrLf)
                             strSei = CON_ERROR_MARK & strSei
-                        Else
-                            strSei = strSei
                         End If
                         dr.Item("姓") = strSei
 
@@ -1857,8 +1811,6 @@ Public Class frmMain
                         ElseIf strMei.Length > 20 Then
                             strErr1 = strErr1 & String.Format("【{0}行目】({1}):{2}文字以下です。{3}", intRowCnt + 1, "名", 20, vbCrLf)
                             strMei = CON_ERROR_MARK & strMei
-                        Else
-                            strMei = strMei
                         End If
                         dr.Item("名") = strMei
 
@@ -1887,16 +1839,12 @@ Public Class frmMain
                         If strSei.Length > 20 Then
                             strErr1 = strErr1 & String.Format("【{0}行目】({1}):{2}文字以下です。{3}", intRowCnt + 1, "姓 (カナ)", 20, vbCrLf)
                             strSei = CON_ERROR_MARK & strSei
-                        Else
-                            strSei = strSei
                         End If
                         dr.Item("姓 (カナ)") = StrConv(strSei, VbStrConv.Wide, &H411)
 
                         If strMei.Length > 20 Then
                             strErr1 = strErr1 & String.Format("【{0}行目】({1}):{2}文字以下です。{3}", intRowCnt + 1, "名 (カナ)", 20, vbCrLf)
                             strMei = CON_ERROR_MARK & strMei
-                        Else
-                            strMei = strMei
                         End If
                         dr.Item("名 (カナ)") = StrConv(strMei, VbStrConv.Wide, &H411)
 
@@ -2001,8 +1949,7 @@ Public Class frmMain
                         '電話番号□
                         strTemp = dtRead.Rows(intRowCnt).Item(12).ToString
                         If strTemp <> "" Then
-                            Dim blnRtn As Boolean = SCom.IsTelNo(strTemp)
-                            If blnRtn = False Then
+                            If SCom.IsTelNo(strTemp) = False Then
                                 strErr1 = strErr1 & String.Format("【{0}行目】({1}):不正な値です。{2}", intRowCnt + 1, "電話番号", vbCrLf)
                                 strTemp = CON_ERROR_MARK & strTemp
                             End If
@@ -2108,9 +2055,7 @@ Public Class frmMain
             End If
 
             If dtTemp IsNot Nothing Then
-                With dgvList1
-                    sReDrow(pstrMode, dtTemp)
-                End With
+                sReDrow(pstrMode, dtTemp)
             End If
 
             ' Finally runs after this Exit Sub too, restoring the cursor and progress bar and
@@ -2120,7 +2065,7 @@ Public Class frmMain
         Catch ex As Exception
             clsStreamWriter.fERRLOG(ex.ToString)
             lblStatusKensuOK.Text = "エラー"
-            lblStatusKensuNG.Text = ex.Message.ToString
+            lblStatusKensuNG.Text = ex.Message
             Dim strMessage As String = String.Format("エラー:{0}{1}", vbCrLf, ex.Message)
             MessageBox.Show(strMessage, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
@@ -2173,7 +2118,7 @@ Public Class frmMain
         Catch ex As Exception
             clsStreamWriter.fERRLOG(ex.ToString)
             lblStatusKensuOK.Text = "エラー"
-            lblStatusKensuNG.Text = ex.Message.ToString
+            lblStatusKensuNG.Text = ex.Message
             Dim strMessage As String = String.Format("エラー:{0}{1}", vbCrLf, ex.Message)
             MessageBox.Show(strMessage, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
