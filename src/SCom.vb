@@ -29,8 +29,8 @@ Public Class SCom
         dNewDate = DateTime.Parse(String.Format("{0}/{1}/{2}", strYYYY, strMM, strDD))
         If IsDate(dNewDate) = False Then Exit Function
 
-        Dim strHHMMSS = pnTime.ToString.PadLeft("HHDDSS".Length, "0")
-        Dim strHHMMSS2 = strHHMMSS.Substring(strHHMMSS.Length - "HHDDSS".Length)
+        Dim strHHMMSS = pnTime.ToString.PadLeft("HHMMSS".Length, "0")
+        Dim strHHMMSS2 = strHHMMSS.Substring(strHHMMSS.Length - "HHMMSS".Length)
         strHH = SCom.Mid(strHHMMSS2, 1, 2)
         strMI = SCom.Mid(strHHMMSS2, 3, 2)
         strSS = SCom.Mid(strHHMMSS2, 5, 2)
@@ -105,18 +105,18 @@ Public Class SCom
         fGetIntMM = strHHMMSS.Substring(strHHMMSS.Length - 2)
     End Function
     '和暦の変換(yyyymmdd)→(年号yy年M月d日)
-    Public Shared Function fGetWareki(pbarth As Integer) As String
+    Public Shared Function fGetWareki(pBirth As Integer) As String
         ' Needs exactly eight digits, otherwise it returns a fixed placeholder. An impossible
         ' month or day makes New DateTime throw. The era name comes from JapaneseCalendar, so
         ' 19890108 gives "平成01年1月8日".
         fGetWareki = ""
         'INTEGERの長さを調べる
-        If "YYYYMMDD".Length <> pbarth.ToString.Length Then
+        If "YYYYMMDD".Length <> pBirth.ToString.Length Then
             fGetWareki = "平成00年00月00日"
             Exit Function
         End If
 
-        Dim strYYYYMMDD = "0000000000" + pbarth.ToString
+        Dim strYYYYMMDD = "0000000000" + pBirth.ToString
         Dim strYYYYMMDD2 = strYYYYMMDD.Substring(strYYYYMMDD.Length - "YYYYMMDD".Length)
 
         Dim strYYYY = SCom.Mid(strYYYYMMDD2, 1, 4)
@@ -142,7 +142,7 @@ Public Class SCom
         Dim d As Date
         Try
             d = DateTime.ParseExact(pWareki, "ggyy年M月d日", jpCl1)
-        Catch Exception As Exception
+        Catch ex As Exception
             fGetSeireki = Date.MinValue
             Exit Function
         End Try
@@ -232,12 +232,12 @@ Public Class SCom
                 Return False
             End If
 
-            Dim parentFrom As Form = frm.Owner
+            Dim parentForm As Form = frm.Owner
 
-            If parentFrom.Name = pstrControlName Then
+            If parentForm.Name = pstrControlName Then
                 Return True
             End If
-            frm = parentFrom
+            frm = parentForm
         End While
         Return False
     End Function
@@ -256,7 +256,7 @@ Public Class SCom
 
         Dim sfd As System.Windows.Forms.OpenFileDialog = New OpenFileDialog()
 
-        Dim IsStrFilename As String = String.Empty
+        Dim strFilename As String = String.Empty
         sfd.FileName = String.Empty
         sfd.InitialDirectory = String.Empty
         sfd.Filter = "csvファイル(*.csv)|*.csv"
@@ -271,7 +271,7 @@ Public Class SCom
 
         'csvファイル名入力ダイアログを表示
         If sfd.ShowDialog = DialogResult.OK Then
-            IsStrFilename = sfd.FileName
+            strFilename = sfd.FileName
             '文字列をすべて繋げる場合にStringBuilder
             Dim sb As System.Text.StringBuilder = New System.Text.StringBuilder()
 
@@ -360,7 +360,7 @@ Public Class SCom
                     Next
                 End With
                 'ファイルへ書き込む
-                Using sw As System.IO.StreamWriter = New System.IO.StreamWriter(IsStrFilename, False, enc)
+                Using sw As System.IO.StreamWriter = New System.IO.StreamWriter(strFilename, False, enc)
                     ' Written in Shift_JIS. Characters that Shift_JIS cannot encode are replaced.
                     sw.WriteLine(sb.ToString())
                 End Using
@@ -387,7 +387,7 @@ Public Class SCom
 
         Dim sfd As System.Windows.Forms.OpenFileDialog = New OpenFileDialog()
 
-        Dim IsStrFilename As String = String.Empty
+        Dim strFilename As String = String.Empty
         sfd.FileName = String.Empty
         sfd.InitialDirectory = String.Empty
         sfd.Filter = "csvファイル(*.csv)|*.csv"
@@ -400,7 +400,7 @@ Public Class SCom
 
         'csvファイル名入力ダイアログを表示
         If sfd.ShowDialog = DialogResult.OK Then
-            IsStrFilename = sfd.FileName
+            strFilename = sfd.FileName
             '文字列をすべて繋げる場合にStringBuilder
             Dim sb As System.Text.StringBuilder = New System.Text.StringBuilder()
 
@@ -488,7 +488,7 @@ Public Class SCom
                     Next
                 End With
                 'ファイルへ書き込む
-                Using sw As System.IO.StreamWriter = New System.IO.StreamWriter(IsStrFilename, False, enc)
+                Using sw As System.IO.StreamWriter = New System.IO.StreamWriter(strFilename, False, enc)
                     sw.WriteLine(sb.ToString())
                 End Using
             Catch ex As Exception
@@ -504,16 +504,14 @@ Public Class SCom
     End Function
 
     'CSV in ArrayList
-    Public Shared Function fCsvToArrayList(csvText As String) As ArrayList
-        ' csvText is a file path, not CSV content. The file is read as code page 932, and each
-        ' list item holds one line's fields as a String array.
+    Public Shared Function fCsvToArrayList(csvFilePath As String) As ArrayList
+        ' The file is read as code page 932, and each list item holds one line's fields as a
+        ' String array.
         Dim arr As ArrayList = New ArrayList()
-        '読み込むCSVファイルが保存されているパスを指定する
-        Dim FilePath As String = csvText
 
         'CSVファイルを開く
         Using MyReader As Microsoft.VisualBasic.FileIO.TextFieldParser =
-          New Microsoft.VisualBasic.FileIO.TextFieldParser(FilePath,
+          New Microsoft.VisualBasic.FileIO.TextFieldParser(csvFilePath,
             System.Text.Encoding.GetEncoding(932))
 
             'フィールドが文字で区切られているとする
@@ -724,8 +722,8 @@ Public Class SCom
             i_SubStr = i_Size
         End If
         'バイト型にする
-        Dim b_Hoge As [Byte]() = System.Text.Encoding.GetEncoding("Shift_JIS").GetBytes(st_Value)
-        Return New String(System.Text.Encoding.GetEncoding("Shift_JIS").GetChars(b_Hoge, 0, i_SubStr))
+        Dim b_Value As [Byte]() = System.Text.Encoding.GetEncoding("Shift_JIS").GetBytes(st_Value)
+        Return New String(System.Text.Encoding.GetEncoding("Shift_JIS").GetChars(b_Value, 0, i_SubStr))
     End Function
 
 
@@ -752,8 +750,8 @@ Public Class SCom
             i_Start = i_Size - i_SubStr
         End If
         'バイト変換
-        Dim b_Hoge As [Byte]() = System.Text.Encoding.GetEncoding("Shift_JIS").GetBytes(st_Value)
-        Return New String(System.Text.Encoding.GetEncoding("Shift_JIS").GetChars(b_Hoge, i_Start, i_SubStr))
+        Dim b_Value As [Byte]() = System.Text.Encoding.GetEncoding("Shift_JIS").GetBytes(st_Value)
+        Return New String(System.Text.Encoding.GetEncoding("Shift_JIS").GetChars(b_Value, i_Start, i_SubStr))
     End Function
 
 
@@ -790,8 +788,8 @@ Public Class SCom
         End If
 
         'バイト両変換
-        Dim b_Hoge As [Byte]() = System.Text.Encoding.GetEncoding("Shift_JIS").GetBytes(st_Value)
-        Return New String(System.Text.Encoding.GetEncoding("Shift_JIS").GetChars(b_Hoge, st, i_SubStr))
+        Dim b_Value As [Byte]() = System.Text.Encoding.GetEncoding("Shift_JIS").GetBytes(st_Value)
+        Return New String(System.Text.Encoding.GetEncoding("Shift_JIS").GetChars(b_Value, st, i_SubStr))
     End Function
 #End Region
 
@@ -802,11 +800,11 @@ Public Class SCom
     ''' For example, ("ABあ", 1) gives 3.
     ''' </summary>
     Public Shared Function Chk_HanZenString(ByVal PIstrChkstr As String, ByVal PIintChktype As Integer) As Long
-        Const INT_Hankaku = 0
+        Const INT_HANKAKU = 0
         Const INT_ZENKAKU = 1
 
 
-        Dim varEncording As System.Text.Encoding = System.Text.Encoding.GetEncoding("Shift_JIS")
+        Dim varEncoding As System.Text.Encoding = System.Text.Encoding.GetEncoding("Shift_JIS")
 
         Dim varChkstring As String = ""
 
@@ -821,9 +819,9 @@ Public Class SCom
 
             'VB6.0ではとても難しかった、文字を二分以下に変換できるかチェック。
 
-            If varEncording.GetByteCount(varChkstring) = 1 Then
+            If varEncoding.GetByteCount(varChkstring) = 1 Then
                 Select Case PIintChktype
-                    Case INT_Hankaku
+                    Case INT_HANKAKU
                         varRtn = vari
                         Exit For
                 End Select

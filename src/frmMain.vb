@@ -33,7 +33,7 @@ Public Class frmMain
 
     ''' <summary>
     ''' Rows that passed or failed all checks, per list: 1 is employee and 2 is family.
-    ''' pSubFormReDrow uses them for export enabling, the status text and the grid heights.
+    ''' pSubFormReDraw uses them for export enabling, the status text and the grid heights.
     ''' </summary>
     Private m_List1OKcnt As Long = 0
     Private m_List2OKcnt As Long = 0
@@ -156,7 +156,7 @@ Public Class frmMain
         End With
 
         ' With all counters at zero this disables export.
-        pSubFormReDrow()
+        pSubFormReDraw()
 
         ' The title shows the file version of the running assembly and the selected template
         ' version.
@@ -187,7 +187,7 @@ Public Class frmMain
             m_List2NGcnt = 0
         End If
 
-        pSubFormReDrow()
+        pSubFormReDraw()
     End Sub
 #End Region
 
@@ -242,7 +242,7 @@ Public Class frmMain
     End Sub
 
     Private Sub chkExcel_CheckedChanged(sender As Object, e As EventArgs) Handles chkExcel.CheckedChanged
-        pSubFormReDrow()
+        pSubFormReDraw()
     End Sub
 #End Region
 
@@ -383,7 +383,7 @@ Public Class frmMain
             Finally
                 Cursor.Current = Cursors.Default
                 proBar.Visible = False
-                pSubFormReDrow()
+                pSubFormReDraw()
             End Try
         End If
     End Sub
@@ -2055,7 +2055,7 @@ Public Class frmMain
             End If
 
             If dtTemp IsNot Nothing Then
-                sReDrow(pstrMode, dtTemp)
+                sReDraw(pstrMode, dtTemp)
             End If
 
             ' Finally runs after this Exit Sub too, restoring the cursor and progress bar and
@@ -2071,18 +2071,18 @@ Public Class frmMain
         Finally
             Cursor.Current = Cursors.Default
             proBar.Visible = False
-            pSubFormReDrow()
+            pSubFormReDraw()
         End Try
     End Sub
 #End Region
 
-#Region "  "
+#Region " 再描画 "
     ''' <summary>
     ''' DataGridView再描画処理
     ''' </summary>
     ''' <param name="pDt"></param>
     ''' <remarks></remarks>
-    Private Sub sReDrow(pstrMode As String, pDt As DataTable)
+    Private Sub sReDraw(pstrMode As String, pDt As DataTable)
         ' This binds the checked table to the grid chosen by mode and makes the grid read-only, so
         ' edits cannot bypass the checks.
         Try
@@ -2131,7 +2131,7 @@ Public Class frmMain
     ''' フォームの再描画
     ''' </summary>
     ''' <remarks></remarks>
-    Private Sub pSubFormReDrow()
+    Private Sub pSubFormReDraw()
         ' Export is enabled only when at least one row in either list passed, and either no list
         ' has a failed row or "エラーがあっても出力する" is checked. Example: list 1 with 0 OK and 3 NG rows
         ' plus an empty list 2 stays disabled even with the box checked, because there is no OK
